@@ -409,8 +409,8 @@ Partial Public Class mFrmH2507MT
             ' mode number from 1 to 16.
             gintINMode = intMode
 
-            BUNSEKI.Item(gintBunseki_Line).intMode = gintINMode
-            BUNSEKI.Item(gintBunseki_Line).strName = gstrModeName(gintINMode)
+            BUNSEKI(gintBunseki_Line).intMode = gintINMode
+            BUNSEKI(gintBunseki_Line).strName = gstrModeName(gintINMode)
 
             '***(条件)
             Call subBunseki_Jyouken_Disp()
@@ -451,12 +451,12 @@ Partial Public Class mFrmH2507MT
                     ' 98 needs an earlier step, because the snapshot and the mode are read from
                     ' the decremented line.
                     gintBunseki_Line = gintBunseki_Line - 1
-                    intMode = BUNSEKI.Item(gintBunseki_Line).intMode
+                    intMode = BUNSEKI(gintBunseki_Line).intMode
 
                     gdtbDisp.Clear()
 
-                    For intI = 0 To BUNSEKI.Item(gintBunseki_Line).gdtbBack.Rows.Count - 1
-                        objRow = BUNSEKI.Item(gintBunseki_Line).gdtbBack.Rows(intI)
+                    For intI = 0 To BUNSEKI(gintBunseki_Line).gdtbBack.Rows.Count - 1
+                        objRow = BUNSEKI(gintBunseki_Line).gdtbBack.Rows(intI)
                         gdtbDisp.ImportRow(objRow)
                     Next
 
@@ -465,11 +465,11 @@ Partial Public Class mFrmH2507MT
                 Case Else
                     ' Snapshot the rows shown at this step before moving on, so a later 98
                     ' restores exactly this view.
-                    BUNSEKI.Item(gintBunseki_Line).gdtbBack.Clear()
+                    BUNSEKI(gintBunseki_Line).gdtbBack.Clear()
 
                     For intI = 0 To gdtbDisp.Rows.Count - 1
                         objRow = gdtbDisp.Rows(intI)
-                        BUNSEKI.Item(gintBunseki_Line).gdtbBack.ImportRow(objRow)
+                        BUNSEKI(gintBunseki_Line).gdtbBack.ImportRow(objRow)
                     Next
 
                     gintBunseki_Line = gintBunseki_Line + 1
@@ -518,27 +518,27 @@ Partial Public Class mFrmH2507MT
                 For intI = 1 To gintBunseki_Line - 1
                     Select Case intI
                         Case 1
-                            .lblTenpo.Text = BUNSEKI.Item(intI).strName
+                            .lblTenpo.Text = BUNSEKI(intI).strName
                             Call subBunseki_Jyouken_Disp1(intI, strCDData, strNMData)
                             .lblTenpoCD.Text = strCDData
                             .lblTenpoNm.Text = strNMData
                         Case 2
-                            .lblDbnri.Text = BUNSEKI.Item(intI).strName
+                            .lblDbnri.Text = BUNSEKI(intI).strName
                             Call subBunseki_Jyouken_Disp1(intI, strCDData, strNMData)
                             .lblDbnriCD.Text = strCDData
                             .lblDbnriNm.Text = strNMData
                         Case 3
-                            .lblBunri.Text = BUNSEKI.Item(intI).strName
+                            .lblBunri.Text = BUNSEKI(intI).strName
                             Call subBunseki_Jyouken_Disp1(intI, strCDData, strNMData)
                             .lblBunriCD.Text = strCDData
                             .lblBunriNM.Text = strNMData
                         Case 4
-                            .lblBumon.Text = BUNSEKI.Item(intI).strName
+                            .lblBumon.Text = BUNSEKI(intI).strName
                             Call subBunseki_Jyouken_Disp1(intI, strCDData, strNMData)
                             .lblBumonCD.Text = strCDData
                             .lblBumonNM.Text = strNMData
                         Case 5
-                            .lblSonota.Text = BUNSEKI.Item(intI).strName
+                            .lblSonota.Text = BUNSEKI(intI).strName
                             Call subBunseki_Jyouken_Disp1(intI, strCDData, strNMData)
                             .lblSonotaCD.Text = strCDData
                             .lblSonotaNM.Text = strNMData
@@ -553,37 +553,37 @@ Partial Public Class mFrmH2507MT
     Private Sub subBunseki_Jyouken_Disp1(intI As Integer, ByRef strCD As String, ByRef strNM As String)
         Dim intMode As Integer
         Dim strBUMON As String = ""
-        intMode = BUNSEKI.Item(intI).intMode
+        intMode = BUNSEKI(intI).intMode
         ' An intALL of 0 is shown as "ALL" with a blank name, whatever the mode.
-        If BUNSEKI.Item(intI).intALL = 0 Then
+        If BUNSEKI(intI).intALL = 0 Then
             strCD = "ALL"
             strNM = ""
         Else
             Select Case intMode
                 Case 5 '得意先 
-                    strCD = BUNSEKI.Item(intI).strKey
-                    strNM = BUNSEKI.Item(intI).strKeyNM
+                    strCD = BUNSEKI(intI).strKey
+                    strNM = BUNSEKI(intI).strKeyNM
                 Case 6 'カラー
                     ' For color (6) and size (9), the name is shown only when the matching select
                     ' setting is 0; otherwise only the code appears.
                     If gintColor_Select = 0 Then
-                        strCD = BUNSEKI.Item(intI).strKey
-                        strNM = BUNSEKI.Item(intI).strKeyNM
+                        strCD = BUNSEKI(intI).strKey
+                        strNM = BUNSEKI(intI).strKeyNM
                     Else
-                        strCD = BUNSEKI.Item(intI).strKey
+                        strCD = BUNSEKI(intI).strKey
                         strNM = ""
                     End If
                 Case 9 'サイズ
                     If gintSize_Select = 0 Then
-                        strCD = BUNSEKI.Item(intI).strKey
-                        strNM = BUNSEKI.Item(intI).strKeyNM
+                        strCD = BUNSEKI(intI).strKey
+                        strNM = BUNSEKI(intI).strKeyNM
                     Else
-                        strCD = BUNSEKI.Item(intI).strKey
+                        strCD = BUNSEKI(intI).strKey
                         strNM = ""
                     End If
                 Case Else
-                    strCD = BUNSEKI.Item(intI).strKey
-                    strNM = BUNSEKI.Item(intI).strKeyNM
+                    strCD = BUNSEKI(intI).strKey
+                    strNM = BUNSEKI(intI).strKeyNM
             End Select
         End If
 
