@@ -32,6 +32,15 @@ Partial Public Class mFrmH2507MT
             AddHandler .Frmプリント範囲_Out, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_OutEventHandler(AddressOf gFrmプリント範囲_Out)
             AddHandler .Frmプリント範囲_ShownGo, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_ShownGoEventHandler(AddressOf Me.gFrmプリント範囲_ShownGo)
             AddHandler .Frmプリント範囲_Disp_New_Go, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Disp_New_GoEventHandler(AddressOf Me.gFrmプリント範囲_Disp_New_Go)
+            AddHandler .Frmプリント範囲_TxtIn, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtInEventHandler(AddressOf Me.gFrmプリント範囲_TxtIn)
+            AddHandler .Frmプリント範囲_TxtChg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_TxtChgEventHandler(AddressOf Me.gFrmプリント範囲_TxtChg)
+            AddHandler .Frmプリント範囲_Lost, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_LostEventHandler(AddressOf Me.gFrmプリント範囲_Lost)
+            AddHandler .Frmプリント範囲_Got, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_GotEventHandler(AddressOf Me.gFrmプリント範囲_Got)
+            AddHandler .Frmプリント範囲_Rbn1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn1ChgEventHandler(AddressOf Me.gFrmプリント範囲_Rbn1Chg)
+            AddHandler .Frmプリント範囲_Rbn2Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn2ChgEventHandler(AddressOf Me.gFrmプリント範囲_Rbn2Chg)
+            AddHandler .Frmプリント範囲_Rbn3Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Rbn3ChgEventHandler(AddressOf Me.gFrmプリント範囲_Rbn3Chg)
+            AddHandler .Frmプリント範囲_Chk1Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk1ChgEventHandler(AddressOf Me.gFrmプリント範囲_Chk1Chg)
+            AddHandler .Frmプリント範囲_Chk2Chg, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_Chk2ChgEventHandler(AddressOf Me.gFrmプリント範囲_Chk2Chg)
 
             .mstr画面定義_File = Me.mstr画面定義_File
 
