@@ -113,8 +113,8 @@ Namespace Frmプリント範囲
                 mgboxChk(intG) = New GroupBox With {.Name = "gbox_chk_" & intG, .Visible = False}
                 mgboxRbn(intG) = New GroupBox With {.Name = "gbox_rbn_" & intG, .Visible = False}
                 For intN = 1 To 8
-                    mchk(intG, intN) = New CheckBox With {.Name = "chk" & intG & "_" & intN, .Tag = intN, .AutoSize = True, .Visible = False}
-                    mrbn(intG, intN) = New RadioButton With {.Name = "rbn" & intG & "_" & intN, .Tag = intN, .AutoSize = True, .Visible = False}
+                    mchk(intG, intN) = New CheckBox With {.Name = "chk" & intG & "_" & intN, .Tag = intG * 10 + intN, .AutoSize = True, .Visible = False}
+                    mrbn(intG, intN) = New RadioButton With {.Name = "rbn" & intG & "_" & intN, .Tag = intG * 10 + intN, .AutoSize = True, .Visible = False}
                     AddHandler mchk(intG, intN).CheckedChanged, AddressOf chk_CheckedChanged
                     AddHandler mrbn(intG, intN).CheckedChanged, AddressOf rbn_CheckedChanged
                     mgboxChk(intG).Controls.Add(mchk(intG, intN))
