@@ -101,6 +101,15 @@ Namespace Frmプリント範囲
             MyBase.Dispose(disposing)
         End Sub
 
+        ''' <summary>モーダル表示。閉じた後、使用不可のまま残ったフォーム (プログラムの主フォーム) を使用可能に戻す。
+        ''' Mono では使用不可のフォームに Close が効かず、終了 (キー 1) 後に主フォームが閉じられないため。</summary>
+        Public Shadows Function ShowDialog() As DialogResult
+            ShowDialog = MyBase.ShowDialog()
+            For Each frm As Form In Application.OpenForms
+                If Not frm.Enabled Then frm.Enabled = True
+            Next
+        End Function
+
         ''' <summary>キー (1～24) を押す。使用可能なら Frmプリント範囲_Out を返す (キー 12 の前に入力チェック、13 は担当者変更)。</summary>
         Public Sub subFkey_Press(ByVal intKey As Integer)
             If intKey < 1 OrElse intKey > 24 OrElse Not Fkey(intKey) Then Exit Sub
@@ -333,6 +342,7 @@ Namespace Frmプリント範囲
             gFrm担当者入力.txt担当者.Text = ""
             If gFrm担当者入力.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             strCd = Trim(gFrm担当者入力.txt担当者.Text)
+            If strCd = "" Then Exit Sub
             If Regex.IsMatch(strCd, "^[0-9]{1,13}$") Then dtr = gdtbTanto.Rows.Find(CLng(strCd))
             If dtr Is Nothing Then
                 CntFP.mcntFPstrMsg = "担当者コード " & strCd & " は登録されていません。"
@@ -430,6 +440,7 @@ Namespace Frmプリント範囲
             Me.AcceptButton = btnOK
             Me.CancelButton = btnCancel
             Me.Controls.AddRange(New Control() {txt担当者, btnOK, btnCancel})
+            Me.ActiveControl = txt担当者
         End Sub
     End Class
 End Namespace

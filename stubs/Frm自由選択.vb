@@ -59,8 +59,9 @@ Namespace Frmプリント範囲
             subSEL_Put()
         End Sub
 
-        Private Sub mFrm自由選択_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-            ' 前回 OK 時の選択に戻す
+        Private Sub mFrm自由選択_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+            ' 表示のたびに前回 OK 時の選択に戻す
+            If Not Me.Visible Then Exit Sub
             For intI As Integer = 0 To lst選択.Items.Count - 1
                 lst選択.SetItemChecked(intI, fncSEL_Get(intI))
             Next
