@@ -13,6 +13,9 @@ Namespace Global.Namespace_frmH2507MT_NS_FORM
         'ファンクションキー(共通の gcntFP をこの画面に載せる)
         Private mcntFP As cntFkeyPanel.cntFkeyPanel
 
+        '段階ごとの並び順(戻った時にその段階の並びに戻す)
+        Private mintSortLine(6) As Integer
+
         Public Sub New()
             InitializeComponent()
         End Sub
@@ -100,6 +103,7 @@ Namespace Global.Namespace_frmH2507MT_NS_FORM
                     Me.Close()
                 Case 3  '戻る(戻り先のモードを次の分析の候補に戻す)
                     Call subNextV_Set(BUNSEKI(gintBunseki_Line - 1).intMode, True)
+                    gintSortMode = mintSortLine(gintBunseki_Line - 1)
                     mintOutMode = 98
                     Me.Close()
                 Case 9  '並替
@@ -132,6 +136,7 @@ Namespace Global.Namespace_frmH2507MT_NS_FORM
                 .gdtbBack = gdtbDisp.Clone()
             End With
             Call subNextV_Set(gintINMode, False)
+            mintSortLine(gintBunseki_Line) = gintSortMode
 
             mintOutMode = gfrmNext.mintMode
             Me.Close()
