@@ -133,15 +133,17 @@ Namespace Frm集計明細
             gudtOutTable_1 = New DataTable
         End Sub
 
-        Protected Overrides Sub OnLoad(e As EventArgs)
+        '表示されるたびに (Shown は初回だけなので VisibleChanged で) 集計を予約する
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Me.Visible Then Return
             '集計が終わるまでに閉じられた時は中止扱い
             gblnCancel = True
-            MyBase.OnLoad(e)
+            Me.BeginInvoke(New MethodInvoker(AddressOf sub集計))
         End Sub
 
-        '表示されたら集計して自ら閉じる
-        Protected Overrides Sub OnShown(e As EventArgs)
-            MyBase.OnShown(e)
+        '集計して自ら閉じる
+        Private Sub sub集計()
             Me.Refresh()
             Try
                 gudtOutTable_1 = Fnc集計実行()
