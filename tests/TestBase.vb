@@ -9,7 +9,7 @@ Public Module TestBase
 
     Private mQueue As New BlockingCollection(Of Action)
     Private mThread As Thread
-    Private WithEvents mTimer As Timer
+    Private WithEvents mTimer As System.Windows.Forms.Timer
     Private mfnc応答 As Func(Of Form, Boolean)
     Private mlst応答済 As New List(Of Form)
 
@@ -48,7 +48,7 @@ Public Module TestBase
         mfnc応答 = fnc
         mlst応答済.Clear()
         If mTimer Is Nothing Then
-            mTimer = New Timer
+            mTimer = New System.Windows.Forms.Timer
             mTimer.Interval = 50
         End If
         mTimer.Enabled = fnc IsNot Nothing
