@@ -188,7 +188,7 @@ Namespace GrapeCity.Win.MultiRow
             End Set
         End Property
 
-        Public ReadOnly Property RowCount As Integer
+        Private ReadOnly Property RowCount As Integer
             Get
                 Return If(mdtvView Is Nothing, 0, mdtvView.Count)
             End Get
