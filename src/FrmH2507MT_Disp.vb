@@ -132,8 +132,6 @@ Namespace Global.Namespace_frmH2507MT_NS_FORM
                     .strKey = CStr(drv("KEY"))
                     .strKeyNM = drv("NAME").ToString()
                 End If
-                '戻る時の控え(行は SubDisp_Main が入れる)
-                .gdtbBack = gdtbDisp.Clone()
             End With
             Call subNextV_Set(gintINMode, False)
             mintSortLine(gintBunseki_Line) = gintSortMode
