@@ -247,6 +247,7 @@ Partial Public Class mFrmH2507MT
             ' dialog appears, and this form closes as soon as the dialog returns.
             .ShowDialog()
 
+            Me.Enabled = True       'Mono は無効(Enabled = False)なフォームの Close を無視する
             Me.Close()
 
         End With
