@@ -27,6 +27,7 @@ Partial Public Class mFrmH2507MT
     Private Sub FrmH2507MT_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim intI As Integer
 
+        If IsDisposed Then Exit Sub     'Mono は Load 中に閉じたフォームにも Shown を起こす
         With gFrmプリント範囲
             ' イベント追加(キーイベントをフックする)   
             AddHandler .Frmプリント範囲_Out, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_OutEventHandler(AddressOf gFrmプリント範囲_Out)

@@ -67,6 +67,7 @@ Partial Public Class mFrmH2507MT
                 Reader.Close()
                 ' This closes the form. Field definitions are then never filled from the file, so
                 ' nothing after this should rely on them.
+                Enabled = True      'Mono は無効なフォームの Close を無視する
                 Close()
             End Try
         Else

@@ -243,6 +243,7 @@ Partial Public Class mFrmH2507MT
 
         '
         Call subXml_画面定義_Read()
+        If IsDisposed Then Exit Sub     '画面定義ファイルの誤りで閉じた
         'KeyCommand取得
         Call SubModeKey_Get()
 
