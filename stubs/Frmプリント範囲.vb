@@ -101,15 +101,6 @@ Namespace Frmプリント範囲
             MyBase.Dispose(disposing)
         End Sub
 
-        ''' <summary>モーダル表示。閉じた後、使用不可のまま残ったフォーム (プログラムの主フォーム) を使用可能に戻す。
-        ''' Mono では使用不可のフォームに Close が効かず、終了 (キー 1) 後に主フォームが閉じられないため。</summary>
-        Public Shadows Function ShowDialog() As DialogResult
-            ShowDialog = MyBase.ShowDialog()
-            For Each frm As Form In Application.OpenForms
-                If Not frm.Enabled Then frm.Enabled = True
-            Next
-        End Function
-
         ''' <summary>キー (1～24) を押す。使用可能なら Frmプリント範囲_Out を返す (キー 12 の前に入力チェック、13 は担当者変更)。</summary>
         Public Sub subFkey_Press(ByVal intKey As Integer)
             If intKey < 1 OrElse intKey > 24 OrElse Not Fkey(intKey) Then Exit Sub
