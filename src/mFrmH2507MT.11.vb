@@ -175,19 +175,17 @@ Partial Public Class mFrmH2507MT
 
             '商品品示のみ
             If (gudt項目Data(13).mintFlag <> 0) Then
-                ' This reads the same report boxes as item 14, so when both items are on, slots 13
-                ' and 15 get the same range.
-                If (CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999) Then
+                If (CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) >= 9999) Then
                 Else
                     .gPara基本(13).blnWhereFlag = True
                     ' When mintToTxtFlag is not 1, only the From box is used and the range holds
                     ' one value; e.g. From 120 gives 120 to 120.
                     If (gudt項目Data(13).mintToTxtFlag = 1) Then
-                        .gPara基本(13).lngFrom = CLng(gFrmプリント範囲.txtレポートFrom.Text)
-                        .gPara基本(13).lngTo = CLng(gFrmプリント範囲.txtレポートTo.Text)
+                        .gPara基本(13).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
+                        .gPara基本(13).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
-                        .gPara基本(13).lngFrom = CLng(gFrmプリント範囲.txtレポートFrom.Text)
-                        .gPara基本(13).lngTo = CLng(gFrmプリント範囲.txtレポートFrom.Text)
+                        .gPara基本(13).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
+                        .gPara基本(13).lngTo = CLng(gFrmプリント範囲.txt委託From.Text)
                     End If
                 End If
             End If

@@ -219,7 +219,6 @@ Partial Public Class mFrmH2507MT
             .CntHP.mcntHP_Disp()
 
             ' At startup only F1, F3, F12 and index 13 are enabled and the mode keys are off.
-            ' Fkey(16) is not listed, so it keeps the value copied in the loop above.
             .Fkey(1) = True
             .Fkey(3) = True
             .Fkey(5) = False
@@ -229,6 +228,7 @@ Partial Public Class mFrmH2507MT
             .Fkey(9) = False
             .Fkey(10) = False
             .Fkey(11) = False
+            .Fkey(16) = False
             .Fkey(17) = False
             .Fkey(18) = False
             .Fkey(19) = False
@@ -449,9 +449,8 @@ Partial Public Class mFrmH2507MT
                     blnEndFlag = True
                     'ModeKey設定(１つ目以降表示する)
                     For intI = 1 To 16
-                        ' Each slot is re-enabled for the next analysis from the visibility stored
-                        ' at the position that mode intI chose.
-                        If gModeData(gstrmodeFlag(intI)).blnVisible = True Then
+                        ' Each position is re-enabled for the next analysis when a mode occupies it.
+                        If gModeData(intI).blnVisible = True Then
                             gModeData(intI).blnNextV = True
                         Else
                             gModeData(intI).blnNextV = False

@@ -162,7 +162,7 @@ Partial Public Class mFrmH2507MT
                             drwWk.Item("KAITENS") = Format(drwWk.Item("KAITEN"), "0.00")
                         End If
                     Case 2 '個数
-                        decZDKEI = (CDec(drwWk.Item("ZKOSU")) + CDec(drwWk.Item("ZKOSU"))) / 2
+                        decZDKEI = (CDec(drwWk.Item("ZKOSU")) + CDec(drwWk.Item("ZKOSU_S"))) / 2
                         If decZDKEI <= 0 Or CDec(drwWk.Item("KOSU")) <= 0 Then
                         Else
                             drwWk.Item("KAITEN") = Format(CDec(drwWk.Item("KOSU")) / decZDKEI, "0.00")

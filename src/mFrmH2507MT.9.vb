@@ -403,7 +403,7 @@ Partial Public Class mFrmH2507MT
 				ObjFrm.CntFP.Refresh()
 				SubFrom_UnLock()
 
-				' Cancel turns on keys 1, 3, 12 and 13 and turns off keys 5 to 11 and 17 to 24.
+				' Cancel turns on keys 1, 3, 12 and 13 and turns off keys 5 to 11 and 16 to 24.
 				' The settings take effect only when subFkey_Function runs after them.
 				ObjFrm.Fkey(1) = True
 				ObjFrm.Fkey(3) = True
@@ -414,6 +414,7 @@ Partial Public Class mFrmH2507MT
 				ObjFrm.Fkey(9) = False
 				ObjFrm.Fkey(10) = False
 				ObjFrm.Fkey(11) = False
+				ObjFrm.Fkey(16) = False
 				ObjFrm.Fkey(17) = False
 				ObjFrm.Fkey(18) = False
 				ObjFrm.Fkey(19) = False

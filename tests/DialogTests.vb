@@ -107,7 +107,7 @@ Public Class DialogTests
                           str.AddRange({dlg.Text, dlg.CntHP.lblPgm.Text, dlg.CntHP.lblInfo.Text, dlg.CntFP.lblKey(12).Text,
                                         dlg.txt店舗From.Text, dlg.txt店舗To.Text, dlg.txt日付From.Text, dlg.cbo店舗From.Items(1).ToString})
                           bln.AddRange({dlg.CntFP.lblKey(12).Enabled, dlg.CntFP.lblKey(13).Enabled, dlg.CntFP.lblKey(5).Enabled,
-                                        dlg.txt店舗From.Visible, dlg.txt大分類From.Visible, dlg.rbn2_6.Checked, dlg.txt日付To.Visible, dlg.gbox_rbn_3.Visible})
+                                        dlg.txt店舗From.Visible, dlg.txt大分類From.Visible, dlg.rbn2_6.Checked, dlg.txt日付To.Visible, dlg.gbox_rbn_3.Visible, dlg.Fkey(16)})
                       End Sub))
         Assert.Equal("商品売上在庫詳細分析", str(0))
         Assert.StartsWith("H2507MT  Ver ", str(1))
@@ -115,7 +115,7 @@ Public Class DialogTests
         Assert.Equal("F12" & vbCrLf & "抽出", str(3))
         Assert.Equal({"0", "99999", Format(Today, "yyyy/MM/dd"), "2 支店"}, str.Skip(4))
         '抽出・担当者は使用可、分析キーは抽出まで使用不可。大分類は定義で非表示。引数なしは期間指定で日付の To も出る
-        Assert.Equal({True, True, False, True, False, True, True, True}, bln)
+        Assert.Equal({True, True, False, True, False, True, True, True, False}, bln)
     End Sub
 
     <Fact>
@@ -171,11 +171,11 @@ Public Class DialogTests
                           strTenpo = 店舗()
                           blnA = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(12), dlg.CntFP.lblKey(5).Enabled}
                           dlg.subFkey_Press(3)
-                          blnB = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(12), dlg.CntFP.lblKey(5).Enabled}
+                          blnB = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(12), dlg.CntFP.lblKey(5).Enabled, dlg.Fkey(16)}
                       End Sub))
         Assert.Equal("1 2", strTenpo)
         Assert.Equal({False, True, False, True}, blnA)
-        Assert.Equal({True, False, True, False}, blnB)
+        Assert.Equal({True, False, True, False, False}, blnB)
     End Sub
 
     <Fact>
