@@ -6,17 +6,6 @@ Imports Frmプリント範囲
 Public Class DialogTests
 
     Private Shared ReadOnly mstrDB As String = Path.Combine(Path.GetTempPath, "h2507mt_dialog_db.xml")
-    Private Shared mex As Exception
-
-    Private Shared Sub 表(ds As DataSet, strName As String, strCols As String, ParamArray rows()() As Object)
-        Dim dtb = ds.Tables.Add(strName)
-        For Each c In strCols.Split(" "c)
-            dtb.Columns.Add(c.TrimEnd("$"c, "#"c), If(c.EndsWith("$"), GetType(String), If(c.EndsWith("#"), GetType(Decimal), GetType(Long))))
-        Next
-        For Each r In rows
-            dtb.Rows.Add(r)
-        Next
-    End Sub
 
     '店舗 1・2 に 2026/12 の売上、担当者 42・43、季節 1・2 (商品はすべて季節 1)
     Private Shared Function データベース() As String
@@ -42,18 +31,6 @@ Public Class DialogTests
         Return "Data Source=" & mstrDB
     End Function
 
-    '画面のメッセージ処理の中で操作する (例外は記録して画面を閉じる)
-    Private Shared Sub 後で(f As Form, a As Action)
-        f.BeginInvoke(New MethodInvoker(Sub()
-                                            Try
-                                                a()
-                                            Catch ex As Exception
-                                                If mex Is Nothing Then mex = ex
-                                                If f.Visible Then f.Close()
-                                            End Try
-                                        End Sub))
-    End Sub
-
     '次に f が表示されたら a で応える
     Private Shared Sub 答える(f As Form, a As Action)
         Dim h As EventHandler = Nothing
@@ -67,7 +44,7 @@ Public Class DialogTests
 
     ''' <summary>起動し (準備の後) プログラムの Shown で範囲画面を開き、操作の後に閉じる。分析画面は開くたび F1 で戻る。</summary>
     Private Shared Sub 範囲画面(操作 As Action(Of mFrmプリント範囲), Optional 準備 As Action = Nothing)
-        mex = Nothing
+        画面例外 = Nothing
         Dim frm = 起動()
         gobjCommDB.mcnnMate.ConnectionString = データベース()
         gobjCommDB.mcnnMate.Open()
@@ -85,7 +62,7 @@ Public Class DialogTests
                                                     End Sub)
                                        End Sub
         呼出(frm, "FrmH2507MT_Shown", frm, EventArgs.Empty)
-        If mex IsNot Nothing Then ExceptionDispatchInfo.Capture(mex).Throw()
+        If 画面例外 IsNot Nothing Then ExceptionDispatchInfo.Capture(画面例外).Throw()
     End Sub
 
     '2026/12 を期間指定で抽出 (F12)

@@ -5,18 +5,6 @@ Imports GrapeCity.Win.MultiRow
 Public Class DispTests
 
     Private Shared ReadOnly mstrDB As String = IO.Path.Combine(IO.Path.GetTempPath, "h2507mt_disp_db.xml")
-    Private Shared mex As Exception
-
-    '表を作る。列名の後ろ $ は文字、# は金額、なしはコード・日付 (Long)
-    Private Shared Sub 表(ds As DataSet, strName As String, strCols As String, ParamArray rows()() As Object)
-        Dim dtb = ds.Tables.Add(strName)
-        For Each c In strCols.Split(" "c)
-            dtb.Columns.Add(c.TrimEnd("$"c, "#"c), If(c.EndsWith("$"), GetType(String), If(c.EndsWith("#"), GetType(Decimal), GetType(Long))))
-        Next
-        For Each r In rows
-            dtb.Rows.Add(r)
-        Next
-    End Sub
 
     '店舗 1 本店 (部門 101 に 1000、102 に 3000)、店舗 2 支店 (101 に 5000)。店舗 1 の店舗予算 8000
     Private Shared Function データベース() As String
@@ -43,24 +31,12 @@ Public Class DispTests
         Return "Data Source=" & mstrDB
     End Function
 
-    '操作を画面のメッセージ処理の中で行う (例外は記録して画面を閉じる)
-    Private Shared Sub 後で(f As Form, a As Action)
-        f.BeginInvoke(New MethodInvoker(Sub()
-                                            Try
-                                                a()
-                                            Catch ex As Exception
-                                                If mex Is Nothing Then mex = ex
-                                                If f.Visible Then f.Close()
-                                            End Try
-                                        End Sub))
-    End Sub
-
     ''' <summary>
     ''' 起動して範囲画面で 2026/12 を抽出 (F12) し、分析画面を開く。分析画面は表示のたびに 操作 の次の一つを受け
     ''' (尽きたら F1)、範囲画面は分析が終わると 後処理 を行ってから閉じる。
     ''' </summary>
     Private Shared Sub 分析(操作() As Action(Of FrmH2507MT_Disp), Optional 後処理 As Action(Of Frmプリント範囲.mFrmプリント範囲) = Nothing)
-        mex = Nothing
+        画面例外 = Nothing
         Dim frm = 起動()
         gobjCommDB.mcnnMate.ConnectionString = データベース()
         gobjCommDB.mcnnMate.Open()
@@ -82,7 +58,7 @@ Public Class DispTests
                                                     End Sub)
                                        End Sub
         呼出(frm, "FrmH2507MT_Shown", frm, EventArgs.Empty)
-        If mex IsNot Nothing Then ExceptionDispatchInfo.Capture(mex).Throw()
+        If 画面例外 IsNot Nothing Then ExceptionDispatchInfo.Capture(画面例外).Throw()
     End Sub
 
     'キーボードのキーを画面に送る

@@ -6,17 +6,6 @@ Public Class EngineTests
 
     Private Shared ReadOnly mstrDB As String = IO.Path.Combine(IO.Path.GetTempPath, "h2507mt_engine_db.xml")
 
-    '表を作る。列名の後ろ $ は文字、# は金額 (Decimal)、なしはコード・日付 (Long)
-    Private Shared Sub 表(ds As DataSet, strName As String, strCols As String, ParamArray rows()() As Object)
-        Dim dtb = ds.Tables.Add(strName)
-        For Each c In strCols.Split(" "c)
-            dtb.Columns.Add(c.TrimEnd("$"c, "#"c), If(c.EndsWith("$"), GetType(String), If(c.EndsWith("#"), GetType(Decimal), GetType(Long))))
-        Next
-        For Each r In rows
-            dtb.Rows.Add(r)
-        Next
-    End Sub
-
     '小さなデータベース: 店舗 1・2、商品 1001 (部門 101 = 大分類 1・分類 11) と 1002 (部門 102 = 2・21)
     Private Shared Function データベース(Optional blnYosan As Boolean = True) As String
         Dim ds As New DataSet("DB")

@@ -118,4 +118,29 @@ Public Module TestBase
         End Get
     End Property
 
+    '表を作る。列名の後ろ $ は文字、# は金額 (Decimal)、なしはコード・日付 (Long)
+    Public Sub 表(ds As DataSet, strName As String, strCols As String, ParamArray rows()() As Object)
+        Dim dtb = ds.Tables.Add(strName)
+        For Each c In strCols.Split(" "c)
+            dtb.Columns.Add(c.TrimEnd("$"c, "#"c), If(c.EndsWith("$"), GetType(String), If(c.EndsWith("#"), GetType(Decimal), GetType(Long))))
+        Next
+        For Each r In rows
+            dtb.Rows.Add(r)
+        Next
+    End Sub
+
+    Public 画面例外 As Exception
+
+    '画面のメッセージ処理の中で操作する (例外は 画面例外 に記録して画面を閉じる)
+    Public Sub 後で(f As Form, a As Action)
+        f.BeginInvoke(New MethodInvoker(Sub()
+                                            Try
+                                                a()
+                                            Catch ex As Exception
+                                                If 画面例外 Is Nothing Then 画面例外 = ex
+                                                If f.Visible Then f.Close()
+                                            End Try
+                                        End Sub))
+    End Sub
+
 End Module
