@@ -126,13 +126,10 @@ Namespace Frmプリント範囲
         ''' <summary>季節の自由選択一覧を SNAME (MAIN 3) から作る。</summary>
         Public Sub Sub季節自由選択()
             Dim dtb As New DataTable
-            Dim strWhere As String = "MAIN = 3"
             dtb.Columns.Add("CD", GetType(Integer))
-            dtb.Columns.Add("NM", GetType(String))
-            If gobjCommDB IsNot Nothing Then strWhere &= " AND KAISYA = " & CInt(Val(gobjCommDB.Xml初期設定.Xml会社))
-            For Each dtr As DataRow In mcnnMate.DataSet.Tables("SNAME").Select(strWhere, "SUB")
-                dtb.Rows.Add(dtr("SUB"), dtr("NM"))
-            Next
+            With New clsSNAME.mclsSNAME With {.mcnnMate = mcnnMate, .mintKaisya = CInt(Val(gobjCommDB.Xml初期設定.Xml会社)), .mintMain = 3}
+                .fncSNAME_DataTable_Get_Main(dtb, True)
+            End With
             gFrm季節選択.subList_Set(dtb)
             mbtn自由(5).Text = "選択(0)"
         End Sub

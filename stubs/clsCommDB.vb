@@ -112,12 +112,13 @@ Namespace clsCommDB
         'return     : True 取得  False 該当なし
         '******************************************************************************
         Public Function FncGET_MSG(ByVal intFrom As Integer, ByVal intTo As Integer) As Boolean
-            Dim dtrMsg() As DataRow
+            Dim dtrMsg As DataRow
 
             mstrMsg_1 = ""
-            dtrMsg = mcnnMate.DataSet.Tables("MSG").Select("NO >= " & intFrom & " AND NO <= " & intTo, "NO")
-            If dtrMsg.Length = 0 Then Return False
-            mstrMsg_1 = dtrMsg(0)("MSG")
+            dtrMsg = mcnnMate.DataSet.Tables("MSG").AsEnumerable().Where(Function(r) CInt(r("NO")) >= intFrom AndAlso CInt(r("NO")) <= intTo) _
+                .OrderBy(Function(r) CInt(r("NO"))).FirstOrDefault()
+            If dtrMsg Is Nothing Then Return False
+            mstrMsg_1 = dtrMsg("MSG")
             Return True
         End Function
     End Class

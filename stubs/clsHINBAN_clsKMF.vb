@@ -12,11 +12,11 @@ Namespace clsHINBAN
         Public mstrHINBAN_NM As String = ""
 
         Public Function Fnc品番_Check() As Boolean
-            Dim dtr() As DataRow = mcnnMate.DataSet.Tables("HINBAN").Select(
-                "KAISYA = " & mintKAISYA & " AND MAKER = " & mintMAKER & " AND HINBAN = '" & Replace(mstrHINBAN, "'", "''") & "'")
+            Dim dtr As DataRow = mcnnMate.DataSet.Tables("HINBAN").AsEnumerable().FirstOrDefault(
+                Function(r) CInt(r("KAISYA")) = mintKAISYA AndAlso CInt(r("MAKER")) = mintMAKER AndAlso CStr(r("HINBAN")) = mstrHINBAN)
             mstrHINBAN_NM = ""
-            If dtr.Length = 0 Then Return False
-            mstrHINBAN_NM = dtr(0)("NM")
+            If dtr Is Nothing Then Return False
+            mstrHINBAN_NM = dtr("NM")
             Return True
         End Function
     End Class
@@ -31,10 +31,11 @@ Namespace clsKMF
         Public mstrKmf_Name As String = ""
 
         Public Function fncKmf_Check() As Boolean
-            Dim dtr() As DataRow = mcnnMate.DataSet.Tables("KMF").Select("KAISYA = " & mintKaisya & " AND CD = " & mlngCd)
+            Dim dtr As DataRow = mcnnMate.DataSet.Tables("KMF").AsEnumerable().FirstOrDefault(
+                Function(r) CInt(r("KAISYA")) = mintKaisya AndAlso CLng(r("CD")) = mlngCd)
             mstrKmf_Name = ""
-            If dtr.Length = 0 Then Return False
-            mstrKmf_Name = dtr(0)("NM")
+            If dtr Is Nothing Then Return False
+            mstrKmf_Name = dtr("NM")
             Return True
         End Function
     End Class

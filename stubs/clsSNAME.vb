@@ -21,10 +21,8 @@ Namespace clsSNAME
         Public mstrSname_Name As String = ""
 
         Private Function fncRow(ByVal intKaisya As Integer, ByVal intMain As Integer, ByVal lngSub As Long) As DataRow
-            Dim dtr() As DataRow = mcnnMate.DataSet.Tables("SNAME").Select(
-                "KAISYA = " & intKaisya & " AND MAIN = " & intMain & " AND SUB = " & lngSub)
-            If dtr.Length = 0 Then Return Nothing
-            Return dtr(0)
+            Return mcnnMate.DataSet.Tables("SNAME").AsEnumerable().FirstOrDefault(
+                Function(r) CInt(r("KAISYA")) = intKaisya AndAlso CInt(r("MAIN")) = intMain AndAlso CLng(r("SUB")) = lngSub)
         End Function
 
         '******************************************************************************
@@ -60,8 +58,8 @@ Namespace clsSNAME
             If Not dtbOut.Columns.Contains("NM") Then dtbOut.Columns.Add("NM", GetType(String))
             If Not dtbOut.Columns.Contains("VALUE1") Then dtbOut.Columns.Add("VALUE1", GetType(Decimal))
             If blnClear Then dtbOut.Rows.Clear()
-            For Each dtr As DataRow In mcnnMate.DataSet.Tables("SNAME").Select(
-                    "KAISYA = " & mintKaisya & " AND MAIN = " & mintMain, "SUB")
+            For Each dtr As DataRow In mcnnMate.DataSet.Tables("SNAME").AsEnumerable().Where(
+                    Function(r) CInt(r("KAISYA")) = mintKaisya AndAlso CInt(r("MAIN")) = mintMain).OrderBy(Function(r) CLng(r("SUB")))
                 dtbOut.Rows.Add(dtr("SUB"), dtr("NM"), dtr("VALUE1"))
             Next
             Return dtbOut.Rows.Count > 0

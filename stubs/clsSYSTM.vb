@@ -21,10 +21,11 @@ Namespace clsSYSTM
         '機能      : mudtSYSTM(0).mintKAISYA のシステム行を取得
         '******************************************************************************
         Public Function fncシステム_get() As Boolean
-            Dim dtr() As DataRow = mcnnMate.DataSet.Tables("SYSTM").Select("KAISYA = " & mudtSYSTM(0).mintKAISYA)
-            If dtr.Length = 0 Then Return False
-            mudtSYSTM(0).mintHAJIME = dtr(0)("HAJIME")
-            mudtSYSTM(0).mintSIME = dtr(0)("SIME")
+            Dim dtr As DataRow = mcnnMate.DataSet.Tables("SYSTM").AsEnumerable().FirstOrDefault(
+                Function(r) CInt(r("KAISYA")) = mudtSYSTM(0).mintKAISYA)
+            If dtr Is Nothing Then Return False
+            mudtSYSTM(0).mintHAJIME = dtr("HAJIME")
+            mudtSYSTM(0).mintSIME = dtr("SIME")
             Return True
         End Function
     End Class
