@@ -153,7 +153,6 @@ Namespace Frmプリント範囲
                 subGroup_Disp(mgboxChk(intG), gudtチェックボックス項目Data(intG), intG, True)
                 subGroup_Disp(mgboxRbn(intG), gudtラジオボックス項目Data(intG), intG, False)
             Next
-            sub日付To_Disp()
 
             RaiseEvent Frmプリント範囲_Disp_New_Go()
         End Sub
@@ -230,7 +229,7 @@ Namespace Frmプリント範囲
             mlbl範囲(intK).Location = New Point(intX + 2, udt.mintPosY + 3)
             mtxtTo(intK).Location = New Point(intX + 24, udt.mintPosY)
             If mcboTo(intK) IsNot Nothing Then mcboTo(intK).Location = New Point(mtxtTo(intK).Right + 1, udt.mintPosY)
-            subTo_Disp(intK, blnShow AndAlso udt.mintToTxtFlag = 1)
+            subTo_Disp(intK, blnShow AndAlso fncTo表示(intK))
         End Sub
 
         Private Sub subTo_Disp(ByVal intK As Integer, ByVal blnShow As Boolean)
