@@ -57,6 +57,7 @@ Namespace Frm集計明細
             "6 BUMON GBUMON", "7 SIIRE GSIIRE", "8 MAKER GMAKER", "9 CLASS GCLASS", "10 SYOHN GSYOHN", "13 ITAKU",
             "15 REPORT GREPORT", "20 REGI", "26 HINBAN GHINBAN", "27 COLONO GCOLOR", "28 SIZENO GSIZE",
             "29 KISETU GKISETU", "32 COLORNM GCOLORNM", "33 SIZENM GSIZENM", "34 TANTO GBUYER"}
+        Private Shared ReadOnly mstr基本項目()() As String = mstr基本.Select(Function(s) s.Split(" "c)).ToArray()
 
         '要求番号  元テーブル  列の接頭辞  種別 (R 期間, K 客数, S 棚卸, A 棚卸以降, Yn 予算種別 n)  列
         '列: 出力=元 は合計、出力:元 は集計行の先頭明細の値、P は商品属性 (商品で集計した時)
@@ -176,7 +177,7 @@ Namespace Frm集計明細
             End If
 
             '集計単位 (intGroup 順)
-            Dim strGrp = (From s In mstr基本 Let a = s.Split(" "c) Where a.Length = 3 AndAlso gPara基本(CInt(a(0))).intGroup >= 0
+            Dim strGrp = (From a In mstr基本項目 Where a.Length = 3 AndAlso gPara基本(CInt(a(0))).intGroup >= 0
                           Order By gPara基本(CInt(a(0))).intGroup Select a).ToList()
             '出力列 (合計 = と 先頭値 :)
             Dim lst列 As New List(Of String)(strReq.Skip(4))
@@ -281,8 +282,8 @@ Namespace Frm集計明細
 
         '条件 (基本項目の範囲、フリー集計、文字範囲)。明細に無い属性の条件は掛けない
         Private Function Fnc条件(h As Dictionary(Of String, Object)) As Boolean
-            For Each s In mstr基本
-                Dim a() As String = s.Split(" "c), k As Integer = CInt(a(0))
+            For Each a() As String In mstr基本項目
+                Dim k As Integer = CInt(a(0))
                 If Not gPara基本(k).blnWhereFlag OrElse Not h.ContainsKey(a(1)) Then Continue For
                 Select Case k
                     Case 26 : If Not Fnc文字範囲(h(a(1)), gstrHINBANFrom, gstrHINBANTo) Then Return False
