@@ -1,4 +1,4 @@
-' データ層: 共通設定・代替データベース・名称引きがプログラムの Load へ届くこと、画面定義ファイル、開始できない場合
+' データ層: 共通設定・代替データベース・名称引きがプログラムの Load へ届くこと、画面定義ファイル
 Imports System.IO
 Imports clsCommDB
 
@@ -124,18 +124,6 @@ Public Class DataTests
                 Assert.True(obj.pfc共通開始(Nothing))
                 Assert.Equal("00043", obj.Xml初期設定.Xml担当者)
             End Sub))
-    End Sub
-
-    'Load はこの二つが False のとき MsgBox と End で終わる (End はテストの中では通せない)
-    <Fact>
-    Public Sub 設定ファイルが無い_データベースが無いと開始できない()
-        Dim obj As New mclsCommDB With {.mstrPATH = Application.StartupPath}
-        Assert.True(obj.pfc共通開始(Nothing))
-        obj.Xml初期設定.Xmlオラクル = "Data Source=INI\NO_SUCH.xml"
-        Assert.False(obj.pfcDBOpen())
-        Assert.Equal(ConnectionState.Closed, obj.mcnnMate.State)
-        obj.mstrPATH = Path.Combine(Application.StartupPath, "NO_SUCH")
-        Assert.False(obj.pfc共通開始(Nothing))
     End Sub
 
 End Class

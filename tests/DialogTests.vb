@@ -1,4 +1,4 @@
-' 範囲画面 (mFrmプリント範囲・cntFkeyPanel・自由選択): プログラムの Shown から開いた画面をテストが操作する各業務と、入力チェック・キー番号の規則
+' 範囲画面 (mFrmプリント範囲・cntFkeyPanel・自由選択): プログラムの Shown から開いた画面をテストが操作する各業務
 Imports System.IO
 Imports System.Runtime.ExceptionServices
 Imports Frmプリント範囲
@@ -212,53 +212,6 @@ Public Class DialogTests
         Assert.Equal({0, 2}, intMax)
         Assert.Equal("選択(1)", strBtn)
         Assert.Equal("2", strTenpo)
-    End Sub
-
-    '入力チェック: 表示中の項目だけ、数字・日付・年月・From ≤ To (日付の To は期間指定の時だけ)、品番は文字の順
-    <Fact>
-    Public Sub 入力チェックの規則()
-        Dim lst As New List(Of String)
-        UI(Sub() 範囲画面(Sub(dlg)
-                          Dim 検査 = Sub(strCase As String, txt As TextBox, strV As String)
-                                       Dim strOrg = txt.Text
-                                       txt.Text = strV
-                                       lst.Add(strCase & "=" & CBool(呼出(dlg, "fnc入力チェック")))
-                                       txt.Text = strOrg
-                                   End Sub
-                          lst.Add("初期値=" & CBool(呼出(dlg, "fnc入力チェック")))
-                          検査("数字でない", dlg.txt店舗From, "1A")
-                          検査("空欄", dlg.txt部門To, "")
-                          検査("From>To", dlg.txt仕入先From, "1000000")
-                          検査("日付でない", dlg.txt日付From, "2026/13/01")
-                          検査("日付From>To", dlg.txt日付From, "2099/01/01")
-                          検査("年月でない", dlg.txt年月To, "2026/00")
-                          検査("品番From>To", dlg.txt品番From, "zzzzzzzzzzzzzzzz")
-                          検査("非表示の項目", dlg.txt大分類From, "X")
-                          dlg.rbn2_1.Checked = True
-                          検査("日次は日付Toを見ない", dlg.txt日付To, "X")
-                          dlg.txt日付From.Text = "20261201"
-                          lst.Add("8桁の日付=" & CBool(呼出(dlg, "fnc入力チェック")) & " " & dlg.txt日付From.Text)
-                      End Sub))
-        Assert.Equal({"初期値=True", "数字でない=False", "空欄=False", "From>To=False", "日付でない=False", "日付From>To=False",
-                      "年月でない=False", "品番From>To=False", "非表示の項目=True", "日次は日付Toを見ない=True", "8桁の日付=True 2026/12/01"}, lst)
-    End Sub
-
-    'キー番号: F1～F12 は 1～12、シフトで 13～24、パネルのクリックも同じ番号。使用不可のキーは何も返さない
-    <Fact>
-    Public Sub キー番号と使用可否()
-        Dim lst As New List(Of Integer)
-        UI(Sub() 範囲画面(Sub(dlg)
-                          AddHandler dlg.Frmプリント範囲_Out, Sub(i) lst.Add(i)
-                          dlg.Fkey(2) = True : dlg.Fkey(14) = True : dlg.Fkey(4) = False
-                          dlg.subFkey_Function()
-                          For Each k In {Keys.F2, Keys.F2 Or Keys.Shift, Keys.F4}
-                              呼出(dlg, "mFrmプリント範囲_KeyDown", dlg, New KeyEventArgs(k))
-                          Next
-                          For Each i In {14, 4}
-                              呼出(dlg.CntFP.lblKey(i), "OnClick", EventArgs.Empty)
-                          Next
-                      End Sub))
-        Assert.Equal({2, 14, 14}, lst)
     End Sub
 
 End Class

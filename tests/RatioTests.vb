@@ -10,9 +10,9 @@ Public Class RatioTests
                呼出(frm, "subDispDataTable_Set")
                Dim r = gdtbDisp.NewRow
                r("KEY") = 1
-               '売上 原価 600・売価 1000・数量 10、在庫 期首/期末 原価 200/400・売価 300/500・数量 3/5、入荷 原価 1200・売価 2000・数量 20
-               For Each kv In {("DKEI", 600D), ("URKEI", 1000D), ("KOSU", 10D), ("ZDKEI_S", 200D), ("ZDKEI", 400D), ("ZUKEI_S", 300D), ("ZUKEI", 500D),
-                               ("ZKOSU_S", 3D), ("ZKOSU", 5D), ("NDKEI", 1200D), ("NUKEI", 2000D), ("NKOSU", 20D)}
+               '売上 原価 600・売価 1000・数量 12、在庫 期首/期末 原価 200/400・売価 300/500・数量 3/5、入荷 原価 1200・売価 2500・数量 16
+               For Each kv In {("DKEI", 600D), ("URKEI", 1000D), ("KOSU", 12D), ("ZDKEI_S", 200D), ("ZDKEI", 400D), ("ZUKEI_S", 300D), ("ZUKEI", 500D),
+                               ("ZKOSU_S", 3D), ("ZKOSU", 5D), ("NDKEI", 1200D), ("NUKEI", 2500D), ("NKOSU", 16D)}
                    r(kv.Item1) = kv.Item2
                Next
                gdtbDisp.Rows.Add(r)
@@ -24,9 +24,9 @@ Public Class RatioTests
                    strSyouka.Add(CStr(r("SYOUKAS")))
                Next
            End Sub)
-        '回転率 = 売上 / ((期末 + 期首) / 2)
-        Assert.Equal({"2.00", "2.50", "2.50"}, strKaiten)
-        Assert.Equal({"50.00%", "50.00%", "50.00%"}, strSyouka)
+        '回転率 = 売上 / ((期末 + 期首) / 2)、消化率 = 売上 / 入荷
+        Assert.Equal({"2.00", "2.50", "3.00"}, strKaiten)
+        Assert.Equal({"50.00%", "40.00%", "75.00%"}, strSyouka)
     End Sub
 
 End Class

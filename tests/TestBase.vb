@@ -80,10 +80,6 @@ Public Module TestBase
         Return obj.GetType.GetField(strName, C_BF).GetValue(obj)
     End Function
 
-    Public Sub 設定(ByVal obj As Object, ByVal strName As String, ByVal objValue As Object)
-        obj.GetType.GetField(strName, C_BF).SetValue(obj, objValue)
-    End Sub
-
     ''' <summary>プログラムの共有状態を起動直後の状態へ戻す(FormClosed が Nothing にするものも作り直す)</summary>
     Public Sub 状態初期化()
         Dim typ As Type = GetType(mFrmH2507MT).Assembly.GetType("H2507MT.Modme_Main")
