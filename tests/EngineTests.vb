@@ -1,4 +1,4 @@
-' 集計エンジン (gFrm集計明細, Frm集計明細.mFrm集計明細): プログラムの抽出を通した売上・前年売上・在庫・予算
+' プログラムの抽出 (Fncデータ取得実行): 期間指定から会社の暦 (gobj日付管理) で決まる範囲と、集計エンジン (gFrm集計明細) が入れる売上・前年売上・在庫・予算
 
 Public Class EngineTests
 
@@ -26,17 +26,36 @@ Public Class EngineTests
         Return "Data Source=" & mstrDB
     End Function
 
+    '起動し、範囲画面の表示項目を店舗 (全店) だけにする
+    Private Shared Function 店舗だけで起動() As mFrmH2507MT
+        Dim frm = 起動()
+        For i As Integer = 0 To UBound(gudt項目Data)
+            gudt項目Data(i).mintFlag = If(i = 1, 1, 0)
+        Next
+        gFrmプリント範囲.txt店舗From.Text = "0"
+        gFrmプリント範囲.txt店舗To.Text = "99999"
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub 四半期指定で当年と前年の抽出範囲が決まる()
+        UI(Sub()
+               Dim frm = 店舗だけで起動()
+               gFrmプリント範囲.txt日付From.Text = "2026/12/15"
+               gint締日 = 20
+               gintRbnFlag2 = 4
+               Assert.True(CBool(TestBase.呼出(frm, "Fncデータ取得実行")))
+               '見本の期首は３月: 12〜2 月の営業月 (20 日締め)
+               Assert.Equal({20261121L, 20270220L, 20251121L, 20260220L}, {glngDate_S, glngDate_E, glngDate_ZS, glngDate_ZE})
+           End Sub)
+    End Sub
+
     <Fact>
     Public Sub 抽出で売上_前年売上_在庫_予算が入る()
         UI(Sub()
-               Dim frm = 起動()
+               Dim frm = 店舗だけで起動()
                gobjCommDB.mcnnMate.ConnectionString = データベース()
                gobjCommDB.mcnnMate.Open()
-               For i As Integer = 0 To UBound(gudt項目Data)
-                   gudt項目Data(i).mintFlag = If(i = 1, 1, 0)
-               Next
-               gFrmプリント範囲.txt店舗From.Text = "0"
-               gFrmプリント範囲.txt店舗To.Text = "99999"
                gFrmプリント範囲.txt日付From.Text = "2026/12/01"
                gFrmプリント範囲.txt日付To.Text = "2026/12/31"
                gintRbnFlag2 = 6
