@@ -91,6 +91,7 @@ Partial Public Class mFrmH2507MT
                 Case 12 : lngKey(0) = CLng(Row.Item("CLASS"))
                 Case 13 : lngKey(0) = CLng(Row.Item("REPORT"))
                 Case 14 : lngKey(0) = CLng(Row.Item("TANTO"))
+                Case 15, 16 : lngKey(0) = 0&                    '軸なし(全件で１レコード)
             End Select
 
             tmpRow = gdtbDisp.Rows.Find(lngKey)                         'マスタを１行検索

@@ -1104,7 +1104,7 @@ Partial Class Template1
         DataCellStyle19.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         DataCellStyle19.Format = "0.00"
         DataCellStyle19.ImeMode = System.Windows.Forms.ImeMode.Off
-        DataCellStyle19.NullValue = "aaa"
+        DataCellStyle19.NullValue = "       "
         DataCellStyle19.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleRight
         Me.LabelCell48.Style = DataCellStyle19
         Me.LabelCell48.TabIndex = 22

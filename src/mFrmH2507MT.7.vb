@@ -720,6 +720,8 @@ NextYosan:
                        '20160416予算対応----------------
                     Case EnmINMode.BUYER
                         prmData(0) = CLng(drView.Item("GBUYER"))
+                    Case 15, 16
+                        prmData(0) = 0&     '軸なし(全件で１レコード)
                 End Select
 
                 ' Per-key rows are assigned, not added, so if a key comes back twice only the last

@@ -33,11 +33,12 @@ Public Class DispTests
 
     ''' <summary>
     ''' 起動して範囲画面で 2026/12 を抽出 (F12) し、分析画面を開く。分析画面は表示のたびに 操作 の次の一つを受け
-    ''' (尽きたら F1)、範囲画面は分析が終わると 後処理 を行ってから閉じる。
+    ''' (尽きたら F1)、範囲画面は分析が終わると 後処理 を行ってから閉じる。準備 は Load の後に行う。
     ''' </summary>
-    Private Shared Sub 分析(操作() As Action(Of FrmH2507MT_Disp), Optional 後処理 As Action(Of Frmプリント範囲.mFrmプリント範囲) = Nothing)
+    Private Shared Sub 分析(操作() As Action(Of FrmH2507MT_Disp), Optional 後処理 As Action(Of Frmプリント範囲.mFrmプリント範囲) = Nothing, Optional 準備 As Action(Of mFrmH2507MT) = Nothing)
         画面例外 = Nothing
         Dim frm = 起動()
+        If 準備 IsNot Nothing Then 準備(frm)
         gobjCommDB.mcnnMate.ConnectionString = データベース()
         gobjCommDB.mcnnMate.Open()
         Dim q As New Queue(Of Action(Of FrmH2507MT_Disp))(操作)
@@ -165,21 +166,40 @@ Public Class DispTests
     End Sub
 
     <Fact>
-    Public Sub J7_終了で範囲画面へ_モードキーで部門から()
-        Dim intLine As Integer = -1, intMode As Integer, strKeys As String = ""
+    Public Sub J7_終了で範囲画面へ_モードキーで部門から_予備の種別は全件で一レコード()
+        Dim intLine As Integer = -1, intMode As Integer, strKeys As String = "", strKeys15 As String = "", decUri() As Decimal = Nothing, lst As New List(Of String)
         UI(Sub() 分析({Sub(f) キー(f, Keys.F1),
                       Sub(f)
                           intMode = gintINMode
                           strKeys = キー列(f)
+                          '分析を終えた後も位置 16 の種別を次の分析項目に出す
+                          次(Nothing, lst)
+                          キー(f, Keys.F12)
+                          キー(f, Keys.F1)
+                      End Sub,
+                      Sub(f)
+                          strKeys15 = キー列(f)
+                          decUri = DirectCast(グリッド(f).DataSource, DataView).Cast(Of DataRowView).SelectMany(Function(r) {CDec(r("URKEI")), CDec(r("KYAKU"))}).ToArray
                           キー(f, Keys.F1)
                       End Sub},
                      Sub(dlg)
                          intLine = gintBunseki_Line
                          dlg.subFkey_Press(6)
+                         'shift F12 (位置 16)
+                         dlg.subFkey_Press(24)
+                     End Sub,
+                     Sub(frm)
+                         '画面定義で種別 15 を位置 16 に出す
+                         gudt帳票ヘッダー項目Data(3).mstrHeaderNm15 = "16"
+                         gudt帳票ヘッダー項目Data(4).mstrHeaderNm15 = "予備"
+                         呼出(frm, "SubModeKey_Get")
                      End Sub))
         Assert.Equal(0, intLine)
         Assert.Equal(CInt(EnmINMode.BUMON), intMode)
         Assert.Equal("101 102 計", strKeys)
+        Assert.Contains("予備", lst)
+        Assert.Equal("0 計", strKeys15)
+        Assert.Equal({9000D, 3D, 9000D, 3D}, decUri)
     End Sub
 
     <Fact>
