@@ -102,8 +102,8 @@ Partial Public Class mFrmH2507MT
                 Else
                     Select Case index
 
-                        Case 53
-                        Case 25
+                        Case C_店舗１F
+                        Case C_委託F
                     End Select
                 End If
                 .mblnChk_Cancel = False

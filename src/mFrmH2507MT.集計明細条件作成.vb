@@ -28,13 +28,13 @@ Partial Public Class mFrmH2507MT
             .gblnUseHinbanMaster = False
             .gParaヒント(4).strHinto = " /*+ INDEX(urtzm urtzm_idx_1) */ "
 
-            If (gudt項目Data(1).mintFlag <> 0) Then
+            If (gudt項目Data(C_店舗).mintFlag <> 0) Then
                 ' When the configured store is the all-store total code, the user's store choice
                 ' applies. Otherwise the report is limited to the configured store alone.
                 If (gintIni処理店舗 = C_TenpoTotal_Cd) Then
                     '2016/03/02　ここに2つ内容の違う同じ処理（If-Then & Else-If-Then）が記述されているのは意味がある
                     'ROLE + ARE の店舗指定と、ROLE + OFFICEの指定とは、処理内容が異なるためである
-                    If (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+                    If (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
                         '店舗フリー集計
                         sub店舗_範囲_To_集計()
                     ElseIf (CLng(gFrmプリント範囲.txt店舗From.Text) = 0 And CLng(gFrmプリント範囲.txt店舗To.Text) >= 99999) Then
@@ -58,7 +58,7 @@ Partial Public Class mFrmH2507MT
             ' Slot 1 always gets a condition, whatever the user chose.
             .gPara基本(1).blnWhereFlag = True
 
-            If (gudt項目Data(4).mintFlag <> 0) Then
+            If (gudt項目Data(C_大分).mintFlag <> 0) Then
                 ' From 0 with To 9999 or more counts as the whole range. The where flag is not
                 ' touched here, so this slot keeps the state subPara_new left.
                 If (CLng(gFrmプリント範囲.txt大分類From.Text) = 0 And CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999) Then
@@ -69,7 +69,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(5).mintFlag <> 0) Then
+            If (gudt項目Data(C_分類).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999) Then
                 Else
                     .gPara基本(5).blnWhereFlag = True
@@ -78,8 +78,8 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(6).mintFlag <> 0) Then
-                If (gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11) Then
+            If (gudt項目Data(C_部門).mintFlag <> 0) Then
+                If (gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11) Then
                     '部門フリー集計
                     sub部門_範囲_To_集計()
                 Else
@@ -92,8 +92,8 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(7).mintFlag <> 0) Then
-                If (gudt項目Data(7).mintFlag = 10 Or gudt項目Data(7).mintFlag = 11) Then
+            If (gudt項目Data(C_仕入先).mintFlag <> 0) Then
+                If (gudt項目Data(C_仕入先).mintFlag = 10 Or gudt項目Data(C_仕入先).mintFlag = 11) Then
                     '仕入先フリー集計
                     sub仕入先_範囲_To_集計()
                 Else
@@ -109,8 +109,8 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(8).mintFlag <> 0) Then
-                If (gudt項目Data(8).mintFlag = 10 Or gudt項目Data(8).mintFlag = 11) Then
+            If (gudt項目Data(C_メーカー).mintFlag <> 0) Then
+                If (gudt項目Data(C_メーカー).mintFlag = 10 Or gudt項目Data(C_メーカー).mintFlag = 11) Then
                     'メーカーフリー集計
                     subメーカー_範囲_To_集計()
                 Else
@@ -126,7 +126,7 @@ Partial Public Class mFrmH2507MT
             ' Item numbers and slot numbers differ from here on. Item 12 feeds slot 9, item 9 slot
             ' 10, item 11 slot 34, item 14 slot 15, item 15 slot 20, and items 16 to 19, 25 and 26
             ' feed slots 26 to 29, 32 and 33.
-            If (gudt項目Data(12).mintFlag <> 0) Then
+            If (gudt項目Data(C_クラス).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0 And CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999) Then
                 Else
                     .gPara基本(9).blnWhereFlag = True
@@ -135,7 +135,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(9).mintFlag <> 0) Then
+            If (gudt項目Data(C_商品).mintFlag <> 0) Then
                 ' The 13-digit bound fits in Long but not in Integer, so these boxes are read with
                 ' CLng.
                 If (CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999) Then
@@ -146,7 +146,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(11).mintFlag <> 0) Then
+            If (gudt項目Data(C_担当者).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txt担当者From.Text) = 0 And CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999) Then
                 Else
                     .gPara基本(34).blnWhereFlag = True
@@ -155,7 +155,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(14).mintFlag <> 0) Then
+            If (gudt項目Data(C_レポート).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999) Then
                 Else
                     .gPara基本(15).blnWhereFlag = True
@@ -164,7 +164,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(15).mintFlag <> 0) Then
+            If (gudt項目Data(C_レジ).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txtレジFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレジTo.Text) >= 9999) Then
                 Else
                     .gPara基本(20).blnWhereFlag = True
@@ -174,13 +174,13 @@ Partial Public Class mFrmH2507MT
             End If
 
             '商品品示のみ
-            If (gudt項目Data(13).mintFlag <> 0) Then
+            If (gudt項目Data(C_委託).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) >= 9999) Then
                 Else
                     .gPara基本(13).blnWhereFlag = True
                     ' When mintToTxtFlag is not 1, only the From box is used and the range holds
                     ' one value; e.g. From 120 gives 120 to 120.
-                    If (gudt項目Data(13).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_委託).mintToTxtFlag = 1) Then
                         .gPara基本(13).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
                         .gPara基本(13).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
@@ -190,7 +190,7 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(16).mintFlag <> 0) Then
+            If (gudt項目Data(C_品番).mintFlag <> 0) Then
                 ' A blank From is written back to the screen's text box as a single space, so the
                 ' full-range test below and the value sent on both see " " rather than an empty
                 ' string.
@@ -201,7 +201,7 @@ Partial Public Class mFrmH2507MT
                 If (gFrmプリント範囲.txt品番From.Text = " " And gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz") Then
                 Else
                     .gPara基本(26).blnWhereFlag = True
-                    If (gudt項目Data(16).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_品番).mintToTxtFlag = 1) Then
                         .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                         .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
                     Else
@@ -211,11 +211,11 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(17).mintFlag <> 0) Then
+            If (gudt項目Data(C_カラー).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999) Then
                 Else
                     .gPara基本(27).blnWhereFlag = True
-                    If (gudt項目Data(17).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_カラー).mintToTxtFlag = 1) Then
                         .gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
                         .gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
                     Else
@@ -225,11 +225,11 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(18).mintFlag <> 0) Then
+            If (gudt項目Data(C_サイズ).mintFlag <> 0) Then
                 If (CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999) Then
                 Else
                     .gPara基本(28).blnWhereFlag = True
-                    If (gudt項目Data(18).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_サイズ).mintToTxtFlag = 1) Then
                         .gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
                         .gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
                     Else
@@ -240,12 +240,12 @@ Partial Public Class mFrmH2507MT
             End If
 
             '商品名称リスト用
-            If (gudt項目Data(25).mintFlag <> 0) Then
+            If (gudt項目Data(C_カラー名称).mintFlag <> 0) Then
                 If (Trim(gFrmプリント範囲.txtカラー名称From.Text) = "") Then gFrmプリント範囲.txtカラー名称From.Text = " "
                 If (gFrmプリント範囲.txtカラー名称From.Text = " " And gFrmプリント範囲.txtカラー名称To.Text >= "zzzzzzzzzz") Then
                 Else
                     .gPara基本(32).blnWhereFlag = True
-                    If (gudt項目Data(25).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_カラー名称).mintToTxtFlag = 1) Then
                         .gstrCOLORNMFrom = gFrmプリント範囲.txtカラー名称From.Text
                         .gstrCOLORNMTo = gFrmプリント範囲.txtカラー名称To.Text
                     Else
@@ -255,12 +255,12 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(26).mintFlag <> 0) Then
+            If (gudt項目Data(C_サイズ名称).mintFlag <> 0) Then
                 If (Trim(gFrmプリント範囲.txtサイズ名称From.Text) = "") Then gFrmプリント範囲.txtサイズ名称From.Text = " "
                 If (gFrmプリント範囲.txtサイズ名称From.Text = " " And gFrmプリント範囲.txtサイズ名称To.Text >= "zzzzzzzzzz") Then
                 Else
                     .gPara基本(33).blnWhereFlag = True
-                    If (gudt項目Data(26).mintToTxtFlag = 1) Then
+                    If (gudt項目Data(C_サイズ名称).mintToTxtFlag = 1) Then
                         .gstrSIZENMFrom = gFrmプリント範囲.txtサイズ名称From.Text
                         .gstrSIZENMTo = gFrmプリント範囲.txtサイズ名称To.Text
                     Else
@@ -270,15 +270,15 @@ Partial Public Class mFrmH2507MT
                 End If
             End If
 
-            If (gudt項目Data(19).mintFlag <> 0) Then
-                If (gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11) Then
+            If (gudt項目Data(C_季節).mintFlag <> 0) Then
+                If (gudt項目Data(C_季節).mintFlag = 10 Or gudt項目Data(C_季節).mintFlag = 11) Then
                     '季節フリー集計
                     sub季節_範囲_To_集計()
                 Else
                     If (CLng(gFrmプリント範囲.txt季節From.Text) = 0 And CLng(gFrmプリント範囲.txt季節To.Text) >= 999) Then
                     Else
                         .gPara基本(29).blnWhereFlag = True
-                        If (gudt項目Data(19).mintToTxtFlag = 1) Then
+                        If (gudt項目Data(C_季節).mintToTxtFlag = 1) Then
                             .gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                             .gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                         Else
