@@ -389,13 +389,13 @@ Partial Public Class mFrmH2507MT
 
 		'戻り値判定
 		Select Case intRet
-			Case 1	'CLOSEの時
+			Case C_F終了	'CLOSEの時
 				'担当者を引き渡して終了
 				glngIni担当者 = ObjFrm.glngIni担当者
 				' The range form is closed first, then this form.
 				ObjFrm.Close()
 				Me.Close()
-			Case 3	'中止の時
+			Case C_F中止	'中止の時
 				' The message is set before cntsubFP_Disp(5) is called, so the redraw shows the
 				' new text.
 				ObjFrm.CntFP.mcntFPstrMsg = ""
@@ -405,8 +405,8 @@ Partial Public Class mFrmH2507MT
 
 				' Cancel turns on keys 1, 3, 12 and 13 and turns off keys 5 to 11 and 16 to 24.
 				' The settings take effect only when subFkey_Function runs after them.
-				ObjFrm.Fkey(1) = True
-				ObjFrm.Fkey(3) = True
+				ObjFrm.Fkey(C_F終了) = True
+				ObjFrm.Fkey(C_F中止) = True
 				ObjFrm.Fkey(5) = False
 				ObjFrm.Fkey(6) = False
 				ObjFrm.Fkey(7) = False
@@ -423,8 +423,8 @@ Partial Public Class mFrmH2507MT
 				ObjFrm.Fkey(22) = False
 				ObjFrm.Fkey(23) = False
 				ObjFrm.Fkey(24) = False
-				ObjFrm.Fkey(12) = True
-				ObjFrm.Fkey(13) = True
+				ObjFrm.Fkey(C_F抽出) = True
+				ObjFrm.Fkey(C_F担当) = True
 				ObjFrm.subFkey_Function()
 
 				' Store input is enabled again so a new range can be entered before the next run.
@@ -483,15 +483,15 @@ Partial Public Class mFrmH2507MT
 			Case 24	 ' Mode16
 				gintBunseki_Line = 1
 				Call SubDisp_Main(gModeData(16).intMode)
-			Case 12	 '実行時
+			Case C_F抽出	 '実行時
 				' If either the condition check or the extraction returns False, nothing below
 				' runs. Keys, lock and display stay as they were.
 				If fnc実行条件チェック() = True Then
 					'実行処理
 					If Fncデータ取得実行() = True Then
 						If mdecRec_Cnt > 0 Then
-							ObjFrm.Fkey(1) = True
-							ObjFrm.Fkey(3) = True
+							ObjFrm.Fkey(C_F終了) = True
+							ObjFrm.Fkey(C_F中止) = True
 
 							'Fキー設定
 							For i As Integer = 1 To 16
@@ -515,8 +515,8 @@ Partial Public Class mFrmH2507MT
 
 							' Keys 12 and 13 stay off while the form is locked. The cancel branch
 							' turns them back on, so a new range has to go through cancel first.
-							ObjFrm.Fkey(12) = False
-							ObjFrm.Fkey(13) = False
+							ObjFrm.Fkey(C_F抽出) = False
+							ObjFrm.Fkey(C_F担当) = False
 							ObjFrm.subFkey_Function()
 
 							ObjFrm.CntFP.mcntFPstrMsg = "範囲指定変更の場合は、中止後、条件変更を行い抽出してください。"

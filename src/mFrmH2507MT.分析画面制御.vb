@@ -219,8 +219,8 @@ Partial Public Class mFrmH2507MT
             .CntHP.mcntHP_Disp()
 
             ' At startup only F1, F3, F12 and index 13 are enabled and the mode keys are off.
-            .Fkey(1) = True
-            .Fkey(3) = True
+            .Fkey(C_F終了) = True
+            .Fkey(C_F中止) = True
             .Fkey(5) = False
             .Fkey(6) = False
             .Fkey(7) = False
@@ -237,8 +237,8 @@ Partial Public Class mFrmH2507MT
             .Fkey(22) = False
             .Fkey(23) = False
             .Fkey(24) = False
-            .Fkey(12) = True
-            .Fkey(13) = True
+            .Fkey(C_F抽出) = True
+            .Fkey(C_F担当) = True
             .subFkey_Function()
 
             ' コマンドラインで起動された場合
