@@ -570,10 +570,10 @@ Partial Public Class mFrmH2507MT
             strNM = ""
         Else
             Select Case intMode
-                Case 5 '得意先 
+                Case EnmINMode.HINBAN '品番
                     strCD = BUNSEKI(intI).strKey
                     strNM = BUNSEKI(intI).strKeyNM
-                Case 6 'カラー
+                Case EnmINMode.COLOR 'カラー
                     ' For color (6) and size (9), the name is shown only when the matching select
                     ' setting is 0; otherwise only the code appears.
                     If gintColor_Select = 0 Then
@@ -583,7 +583,7 @@ Partial Public Class mFrmH2507MT
                         strCD = BUNSEKI(intI).strKey
                         strNM = ""
                     End If
-                Case 9 'サイズ
+                Case EnmINMode.SIZE 'サイズ
                     If gintSize_Select = 0 Then
                         strCD = BUNSEKI(intI).strKey
                         strNM = BUNSEKI(intI).strKeyNM

@@ -456,41 +456,41 @@ NextYosan:
                 ' it. Colour and size use either a code slot or a name slot, depending on
                 ' gintColor_Select and gintSize_Select. The key columns read in
                 ' subdtbData_To_dtbKYAKU follow the same choice.
-                Case 1  '店
+                Case EnmINMode.TENPO  '店
                     .gPara基本(3).intGroup = 0
-                Case 2  '部
+                Case EnmINMode.BUMON  '部
                     .gPara基本(6).intGroup = 0
-                Case 3  '仕入
+                Case EnmINMode.SIIRE  '仕入
                     .gPara基本(7).intGroup = 0
-                Case 4  'メーカー
+                Case EnmINMode.MAKER  'メーカー
                     .gPara基本(8).intGroup = 0
-                Case 5  '品番
+                Case EnmINMode.HINBAN  '品番
                     .gPara基本(26).intGroup = 0
-                Case 6  'カラー
+                Case EnmINMode.COLOR  'カラー
                     If gintColor_Select = 0 Then
                         .gPara基本(27).intGroup = 0
                     Else
                         .gPara基本(32).intGroup = 0
                     End If
-                Case 7  '商品
+                Case EnmINMode.SYOHIN  '商品
                     .gPara基本(10).intGroup = 0
-                Case 8  '季節
+                Case EnmINMode.KISETSU  '季節
                     .gPara基本(29).intGroup = 0
-                Case 9  'サイズ
+                Case EnmINMode.SIZE  'サイズ
                     If gintSize_Select = 0 Then
                         .gPara基本(28).intGroup = 0
                     Else
                         .gPara基本(33).intGroup = 0
                     End If
-                Case 10   '大分類
+                Case EnmINMode.DBNRI   '大分類
                     .gPara基本(4).intGroup = 0
-                Case 11   '分類
+                Case EnmINMode.BUNRI   '分類
                     .gPara基本(5).intGroup = 0
-                Case 12   '小分類
+                Case EnmINMode.SBNRI   '小分類
                     .gPara基本(9).intGroup = 0
-                Case 13  'レポート分類
+                Case EnmINMode.REPORT  'レポート分類
                     .gPara基本(15).intGroup = 0
-                Case 14  'バイヤー
+                Case EnmINMode.BUYER  'バイヤー
                     .gPara基本(34).intGroup = 0
             End Select
 

@@ -63,34 +63,34 @@ Partial Public Class mFrmH2507MT
             End If
 
             Select Case gintINMode
-                Case 1 : lngKey(0) = CLng(Row.Item("TENPO"))           '店
-                Case 2 : lngKey(0) = CLng(Row.Item("BUMON"))           '部門
-                Case 3 : lngKey(0) = CLng(Row.Item("SIIRE"))           '仕入先
-                Case 4 : lngKey(0) = CLng(Row.Item("MAKER"))           'メーカー
-                Case 5
+                Case EnmINMode.TENPO : lngKey(0) = CLng(Row.Item("TENPO"))           '店
+                Case EnmINMode.BUMON : lngKey(0) = CLng(Row.Item("BUMON"))           '部門
+                Case EnmINMode.SIIRE : lngKey(0) = CLng(Row.Item("SIIRE"))           '仕入先
+                Case EnmINMode.MAKER : lngKey(0) = CLng(Row.Item("MAKER"))           'メーカー
+                Case EnmINMode.HINBAN
                     lngKey(0) = CStr(Row.Item("HINBAN"))           '品番
                     strName = Row.Item("HNAME")
-                Case 6
+                Case EnmINMode.COLOR
                     If gintColor_Select = 0 Then
                         lngKey(0) = CLng(Row.Item("COLONO"))        '色
                     Else
                         lngKey(0) = CStr(Row.Item("COLOR")) '名称
                     End If
-                Case 7
+                Case EnmINMode.SYOHIN
                     lngKey(0) = CLng(Row.Item("SYOHN"))        '商品
                     strName = Row.Item("NAME")
-                Case 8 : lngKey(0) = CLng(Row.Item("KISETU"))          '季節 
-                Case 9
+                Case EnmINMode.KISETSU : lngKey(0) = CLng(Row.Item("KISETU"))          '季節 
+                Case EnmINMode.SIZE
                     If gintSize_Select = 0 Then
                         lngKey(0) = CLng(Row.Item("SIZENO"))
                     Else
                         lngKey(0) = CStr(Row.Item("SSIZE"))
                     End If
-                Case 10 : lngKey(0) = CLng(Row.Item("DBNRI"))
-                Case 11 : lngKey(0) = CLng(Row.Item("BUNRI"))
-                Case 12 : lngKey(0) = CLng(Row.Item("CLASS"))
-                Case 13 : lngKey(0) = CLng(Row.Item("REPORT"))
-                Case 14 : lngKey(0) = CLng(Row.Item("TANTO"))
+                Case EnmINMode.DBNRI : lngKey(0) = CLng(Row.Item("DBNRI"))
+                Case EnmINMode.BUNRI : lngKey(0) = CLng(Row.Item("BUNRI"))
+                Case EnmINMode.SBNRI : lngKey(0) = CLng(Row.Item("CLASS"))
+                Case EnmINMode.REPORT : lngKey(0) = CLng(Row.Item("REPORT"))
+                Case EnmINMode.BUYER : lngKey(0) = CLng(Row.Item("TANTO"))
                 Case 15, 16 : lngKey(0) = 0&                    '軸なし(全件で１レコード)
             End Select
 
@@ -101,24 +101,24 @@ Partial Public Class mFrmH2507MT
                 tmpRow("TOTAL") = 0         'データタイプを設定
                 ' Modes 5, 16 and 7 take the name from the source row. The other modes look it up
                 ' from the key.
-                If gintINMode = 5 Then
+                If gintINMode = EnmINMode.HINBAN Then
                     tmpRow("NAME") = strName   '品番小計の場合
                 ElseIf gintINMode = 16 Then
                     tmpRow("NAME") = strName   '品番小計の場合
-                ElseIf gintINMode = 7 Then
+                ElseIf gintINMode = EnmINMode.SYOHIN Then
                     tmpRow("NAME") = strName   '商品小計の場合
                 Else
                     tmpRow("NAME") = FncName_Get(lngKey(0))    'マスタ名称を取得
                 End If
 
                 Select Case gintINMode
-                    Case 6
+                    Case EnmINMode.COLOR
                         If gintColor_Select = 0 Then '色
                             tmpRow("ORDER") = GetColorOrder(CInt(Row.Item("COLONO")))
                         Else
                             tmpRow("ORDER") = GetColorOrder(CStr(Row.Item("COLOR"))) '名称
                         End If
-                    Case 9
+                    Case EnmINMode.SIZE
                         If gintSize_Select = 0 Then
                             tmpRow("ORDER") = GetSizeOrder(CInt(Row.Item("SIZENO")))
                         Else
@@ -135,7 +135,10 @@ Partial Public Class mFrmH2507MT
             End If
 
             Select Case gintINMode
-                Case 1, 2, 3, 4, 7, 8, 10, 11, 12, 13, 14, 15, 16
+                Case EnmINMode.TENPO, EnmINMode.BUMON, EnmINMode.SIIRE _
+                    , EnmINMode.MAKER, EnmINMode.SYOHIN, EnmINMode.KISETSU _
+                    , EnmINMode.DBNRI, EnmINMode.BUNRI, EnmINMode.SBNRI, EnmINMode.REPORT _
+                    , EnmINMode.BUYER, 15, 16
                     ' All grouping modes share one grand-total row, found again by this fixed key
                     ' on every pass. The key sorts after every real numeric key, for example keys
                     ' 3, 12 and then this total. A real key equal to this value would be summed
@@ -143,14 +146,14 @@ Partial Public Class mFrmH2507MT
                     lngKey(0) = 9999999999999999&
                 ' For text keys this value sorts after the usual item numbers and names under the
                 ' KEY sort.
-                Case 5 : lngKey(0) = "zzzzzzzzzzzzzzzz"          '品番
-                Case 6                           '色
+                Case EnmINMode.HINBAN : lngKey(0) = "zzzzzzzzzzzzzzzz"          '品番
+                Case EnmINMode.COLOR                           '色
                     If gintColor_Select = 0 Then
                         lngKey(0) = 9999999999999999&
                     Else
                         lngKey(0) = "zzzzzzzzzzzzzzzz" '名称
                     End If
-                Case 9
+                Case EnmINMode.SIZE
                     If gintSize_Select = 0 Then
                         lngKey(0) = 9999999999999999&
                     Else
@@ -166,7 +169,7 @@ Partial Public Class mFrmH2507MT
                 tmpRow("NAME") = FncTName_Get(gintINMode)         '総合計の場合 
 
                 Select Case gintINMode
-                    Case 6, 9
+                    Case EnmINMode.COLOR, EnmINMode.SIZE
                         ' Only colour and size rows get an ORDER value. In the other modes ORDER
                         ' stays DBNull, which a DataView sorts first, so KEY alone decides the
                         ' order there.

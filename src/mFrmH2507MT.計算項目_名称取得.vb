@@ -225,35 +225,35 @@ Partial Public Class mFrmH2507MT
         ' Modes 5 and 7, and any mode not listed, return an empty string. A key that cannot be
         ' converted by CInt or CLng throws instead of returning.
         Select Case gintINMode
-            Case 1
+            Case EnmINMode.TENPO
                 strName = gFncTenpo_NM_Get(CInt(objKey))
-            Case 2
+            Case EnmINMode.BUMON
                 strName = gFncBumon_NM_get(CInt(objKey))
-            Case 3
+            Case EnmINMode.SIIRE
                 strName = gFncSIIRE_NM_Get(CInt(objKey))
-            Case 4
+            Case EnmINMode.MAKER
                 strName = gFncMaker_NM_Get(CInt(objKey))
-            Case 6
+            Case EnmINMode.COLOR
                 ' A name is looked up only when colours are keyed by number; in the other
                 ' setting the key is already the text and the result is empty.
                 If gintColor_Select = 0 Then
                     strName = gFncSname_NM_Get(8, CInt(objKey))
                 End If
-            Case 8 ' 季節
+            Case EnmINMode.KISETSU ' 季節
                 strName = gFncSname_NM_Get(3, CInt(objKey))
-            Case 9
+            Case EnmINMode.SIZE
                 If gintSize_Select = 0 Then
                     strName = gFncSname_NM_Get(6, CInt(objKey))
                 End If
-            Case 10
+            Case EnmINMode.DBNRI
                 strName = gFncDbnri_NM_Get(CInt(objKey))
-            Case 11
+            Case EnmINMode.BUNRI
                 strName = gFncBunri_NM_get(CInt(objKey))
-            Case 12
+            Case EnmINMode.SBNRI
                 strName = gFncClass_NM_Get(CInt(objKey))
-            Case 13
+            Case EnmINMode.REPORT
                 strName = ""
-            Case 14
+            Case EnmINMode.BUYER
                 ' Staff keys are converted with CLng, unlike the CInt used by the other modes.
                 strName = gFncTanto_NM_Get(CLng(objKey))
         End Select
@@ -361,31 +361,31 @@ Partial Public Class mFrmH2507MT
         blnOK = True
         ' A mode not listed here accepts the row.
         Select Case intMode
-            Case 1  '店舗
+            Case EnmINMode.TENPO  '店舗
                 ' Numeric keys are compared after CLng, so "007" matches 7. A key or column
                 ' that cannot be converted throws.
                 If CLng(strKey) <> CLng(Row.Item("TENPO")) Then
                     blnOK = False
                 End If
-            Case 2  '部門
+            Case EnmINMode.BUMON  '部門
                 If CLng(strKey) <> CLng(Row.Item("BUMON")) Then
                     blnOK = False
                 End If
-            Case 3  '仕入先
+            Case EnmINMode.SIIRE  '仕入先
                 If CLng(strKey) <> CLng(Row.Item("SIIRE")) Then
                     blnOK = False
                 End If
-            Case 4  'メーカー
+            Case EnmINMode.MAKER  'メーカー
                 If CLng(strKey) <> CLng(Row.Item("MAKER")) Then
                     blnOK = False
                 End If
-            Case 5  '品番
+            Case EnmINMode.HINBAN  '品番
                 ' Text keys are compared after Trim on both sides, so padding does not matter
                 ' but letter case does.
                 If Trim(strKey) <> Trim(Row.Item("HINBAN")) Then
                     blnOK = False
                 End If
-            Case 6  '色
+            Case EnmINMode.COLOR  '色
                 ' The column compared must follow the same colour setting used by FncName_Get,
                 ' numeric COLONO when it is 0 and the COLOR text otherwise.
                 If gintColor_Select = 0 Then
@@ -398,15 +398,15 @@ Partial Public Class mFrmH2507MT
                     End If
                 End If
 
-            Case 7  '商品
+            Case EnmINMode.SYOHIN  '商品
                 If CLng(strKey) <> CLng(Row.Item("SYOHN")) Then
                     blnOK = False
                 End If
-            Case 8  '季節
+            Case EnmINMode.KISETSU  '季節
                 If CLng(strKey) <> CLng(Row.Item("KISETU")) Then
                     blnOK = False
                 End If
-            Case 9  'サイズ
+            Case EnmINMode.SIZE  'サイズ
                 ' In the same way, SIZENO is compared when gintSize_Select is 0 and the SSIZE
                 ' text otherwise.
                 If gintSize_Select = 0 Then
@@ -418,23 +418,23 @@ Partial Public Class mFrmH2507MT
                         blnOK = False
                     End If
                 End If
-            Case 10    '大分類
+            Case EnmINMode.DBNRI    '大分類
                 If CLng(strKey) <> CLng(Row.Item("DBNRI")) Then
                     blnOK = False
                 End If
-            Case 11    '分類
+            Case EnmINMode.BUNRI    '分類
                 If CLng(strKey) <> CLng(Row.Item("BUNRI")) Then
                     blnOK = False
                 End If
-            Case 12   ' Class
+            Case EnmINMode.SBNRI   ' Class
                 If CLng(strKey) <> CLng(Row.Item("CLASS")) Then
                     blnOK = False
                 End If
-            Case 13    'レポートNO          -- ﾚﾎﾟｰﾄﾅﾝﾊﾞｰ
+            Case EnmINMode.REPORT    'レポートNO          -- ﾚﾎﾟｰﾄﾅﾝﾊﾞｰ
                 If CLng(strKey) <> CLng(Row.Item("REPORT")) Then
                     blnOK = False
                 End If
-            Case 14    '担当者No
+            Case EnmINMode.BUYER    '担当者No
                 If CLng(strKey) <> CLng(Row.Item("TANTO")) Then
                     blnOK = False
                 End If
