@@ -314,14 +314,10 @@ Partial Public Class mFrmH2507MT
     End Function
 
     ''' <summary>
-    ''' The parameter hides the form-level gintINMode, so the caller's value picks the label,
-    ''' which is the mode name followed by "合計".
+    ''' The total row's label: the name of the given mode followed by "合計".
     ''' </summary>
-    Private Function FncTName_Get(ByVal gintINMode As Integer) As String
-        Dim strName As String
-        strName = ""
-        strName = gstrModeName(gintINMode) & "合計"
-        FncTName_Get = strName
+    Private Function FncTName_Get(ByVal intMode As Integer) As String
+        FncTName_Get = gstrModeName(intMode) & "合計"
     End Function
 
     Private Function FncYuukou_Date(ByVal Row As DataRow) As Boolean
