@@ -91,10 +91,10 @@ Public Class DataTests
                     File.Delete(定義File)
                     起動()
                     Assert.True(File.Exists(定義File))
-                    Assert.Equal("店舗コード*:", gudt項目Data(1).mstrName)
+                    Assert.Equal("店舗コード*:", gudt項目Data(C_店舗).mstrName)
                     File.WriteAllText(定義File, File.ReadAllText(定義File, sjis).Replace("店舗コード*:", "取扱店舗*:"), sjis)
                     起動()
-                    Assert.Equal("取扱店舗*:", gudt項目Data(1).mstrName)
+                    Assert.Equal("取扱店舗*:", gudt項目Data(C_店舗).mstrName)
 
                     File.WriteAllText(定義File, "<?xml version=""1.0""?><XmlData><Xml店舗>", sjis)
                     Dim strMsg As String = Nothing
@@ -105,7 +105,7 @@ Public Class DataTests
                        End Function)
                     Dim frm = 起動()
                     Assert.Equal("定義エラー", strMsg)
-                    Assert.Null(gudt項目Data(1).mstrName)
+                    Assert.Null(gudt項目Data(C_店舗).mstrName)
                     Assert.True(frm.IsDisposed)
                 Finally
                     If bytOrg Is Nothing Then File.Delete(定義File) Else File.WriteAllBytes(定義File, bytOrg)

@@ -70,7 +70,7 @@ Public Class DialogTests
         dlg.rbn2_6.Checked = True
         dlg.txt日付From.Text = strFrom
         dlg.txt日付To.Text = strTo
-        dlg.subFkey_Press(12)
+        dlg.subFkey_Press(C_F抽出)
     End Sub
 
     Private Shared Function 店舗() As String
@@ -109,7 +109,7 @@ Public Class DialogTests
         UI(Sub() 範囲画面(Sub(dlg)
                           dlg.txt店舗From.Text = "500"
                           dlg.txt店舗To.Text = "100"
-                          dlg.subFkey_Press(12)
+                          dlg.subFkey_Press(C_F抽出)
                           strMsg = dlg.CntFP.lblMsg.Text
                           blnErr = dlg.mblnERR_On
                           blnFocus = dlg.txt店舗From.Focused
@@ -146,9 +146,9 @@ Public Class DialogTests
         UI(Sub() 範囲画面(Sub(dlg)
                           抽出(dlg)
                           strTenpo = 店舗()
-                          blnA = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(12), dlg.CntFP.lblKey(5).Enabled}
-                          dlg.subFkey_Press(3)
-                          blnB = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(12), dlg.CntFP.lblKey(5).Enabled, dlg.Fkey(16)}
+                          blnA = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(C_F抽出), dlg.CntFP.lblKey(5).Enabled}
+                          dlg.subFkey_Press(C_F中止)
+                          blnB = {dlg.txt店舗From.Enabled, dlg.Fkey(5), dlg.Fkey(C_F抽出), dlg.CntFP.lblKey(5).Enabled, dlg.Fkey(16)}
                       End Sub))
         Assert.Equal("1 2", strTenpo)
         Assert.Equal({False, True, False, True}, blnA)
@@ -166,12 +166,12 @@ Public Class DialogTests
                                                        dlg.gFrm担当者入力.txt担当者.Text = strCd
                                                        dlg.gFrm担当者入力.btnOK.PerformClick()
                                                    End Sub)
-                              dlg.subFkey_Press(13)
+                              dlg.subFkey_Press(C_F担当)
                               str.AddRange({dlg.CntHP.mcntHP_NAME(8), dlg.CntFP.lblMsg.Text})
                               lng.Add(dlg.glngIni担当者)
                           Next
                           lng.Add(glngIni担当者)
-                          dlg.subFkey_Press(1)
+                          dlg.subFkey_Press(C_F終了)
                           blnClosed = Not dlg.Visible
                           lng.Add(glngIni担当者)
                       End Sub))
@@ -206,8 +206,8 @@ Public Class DialogTests
                           strTenpo = 店舗()
                       End Sub,
                       Sub()
-                          gudt項目Data(1).mintFlag = 10
-                          gudt項目Data(19).mintFlag = 10
+                          gudt項目Data(C_店舗).mintFlag = 10
+                          gudt項目Data(C_季節).mintFlag = 10
                       End Sub))
         Assert.Equal({0, 2}, intMax)
         Assert.Equal("選択(1)", strBtn)

@@ -53,7 +53,7 @@ Public Class DispTests
                                                         dlg.rbn2_6.Checked = True
                                                         dlg.txt日付From.Text = "2026/12/01"
                                                         dlg.txt日付To.Text = "2026/12/31"
-                                                        dlg.subFkey_Press(12)
+                                                        dlg.subFkey_Press(C_F抽出)
                                                         If 後処理 IsNot Nothing Then 後処理(dlg)
                                                         dlg.Close()
                                                     End Sub)
